@@ -1,6 +1,6 @@
 Namespace My.Resources
 
-    'The program's icon, embedded in App.exe as the resource vu.ico.
+    'The program's icon, embedded from My\vu.ico: a blank placeholder, as the icon's art is missing.
     Friend Module Resources
         Friend ReadOnly Property vu() As System.Drawing.Icon
             Get
