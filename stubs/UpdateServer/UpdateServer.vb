@@ -1,7 +1,7 @@
 'Stand-in for the update server, to try and test VersionUpgrade here: mono UpdateServer.exe PORT FOLDER VERSION
 'It listens on 127.0.0.1:PORT, serves one client at a time and writes each request it receives to the console.
-'  "1,<UpfileName>": answers VERSION|<total bytes>|name<size>name<size>..., one gzip block a file under FOLDER\<UpfileName>\
-'                    (and in its sub-folders, named sub\file), joined by ">".
+'  "1,<UpfileName>": answers VERSION|<total bytes>|<entries>, the entries name<size joined by ">", one gzip block a file
+'                    under FOLDER\<UpfileName>\ and in its sub-folders (named sub\file).
 '  "2,<UpfileName>": sends those blocks back to back.   "3,<UpfileName>": the acknowledgement; ends the connection.
 Imports System.IO
 Imports System.Net
